@@ -1,0 +1,2 @@
+<%@ Control Inherits="UserControl_Footer" %>
+<div class="footer">Web Inventory</div>

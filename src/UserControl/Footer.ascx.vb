@@ -1,0 +1,4 @@
+'The application's footer
+Public Class UserControl_Footer
+    Inherits System.Web.UI.UserControl
+End Class
