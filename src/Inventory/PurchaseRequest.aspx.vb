@@ -583,6 +583,7 @@ Partial Class Inventory_PurchaseRequest
                     ElseIf objDocData.DocDetailList(j).DiscountPercent > 0 Then
                         discount = objDocData.DocDetailList(j).DiscountPercent
                         ddlDiscount.SelectedValue = 2
+                        discountAmount = True
                     End If
                     totalPrice = objDocData.DocDetailList(j).MaterialNetPrice
                     position = -1
@@ -1307,9 +1308,9 @@ Partial Class Inventory_PurchaseRequest
                     If IsNumeric(txtDiscount.Text) Then
                         discount = CDec(txtDiscount.Text)
                     End If
+                    ddlVAT.SelectedValue = materials(0).MaterialTaxType
                     totalPrice = objInv.CalculateMaterialTotalPrice(amount, pricePerUnit, discount, discountAmount, ddlVAT.SelectedValue)
                     lbTotal.Text = totalPrice.ToString(formatObject.CurrencyFormat, InvC)
-                    ddlVAT.SelectedValue = materials(0).MaterialTaxType
                 Else
                     btnSaveMaterial.Disabled = True
                     lbMaterialName.Text = "No Data"
@@ -1552,13 +1553,7 @@ Partial Class Inventory_PurchaseRequest
         End If
         Note = ""
         Invoice = ""
-        Dim creditTerm As Integer = 0
-
-        If IsNumeric(txtDay.Text) Then
-            creditTerm = CInt(txtDay.Text)
-        Else
-            creditTerm = 0
-        End If
+        Dim creditTerm As Integer = CInt(ddlTermOfPayment.SelectedValue)
         Note = txtNote.Text.Replace("'", "").Replace("=", "")
         Invoice = txtInvoice.Text.Replace("'", "").Replace("=", "")
 
