@@ -64,11 +64,8 @@ Namespace ClsWebInventory
 
         'The address and database of the shop's own database server
         Public Shared Function GetIPConnection(ByVal objDB As POSMySQL.POSControl.CDBUtil, ByVal objCnn As MySqlConnection, ByVal shopID As Integer, ByRef resultText As String) As List(Of IPConnection_Data)
-            Dim list As New List(Of IPConnection_Data)
-            For Each dr As DataRow In objDB.List("SELECT ipaddress, databasename FROM productlevel WHERE productlevelid=@p0", objCnn, shopID).Rows
-                list.Add(New IPConnection_Data With {.IPConnection = dr("ipaddress"), .DatabaseName = dr("databasename")})
-            Next
-            Return list
+            Return objDB.List("SELECT ipaddress, databasename FROM productlevel WHERE productlevelid=@p0", objCnn, shopID).Rows.Cast(Of DataRow).Select(Function(dr) New IPConnection_Data With {
+                .IPConnection = dr("ipaddress"), .DatabaseName = dr("databasename")}).ToList
         End Function
 
         Public Shared Function PingHost(ByVal ipAddress As String) As Boolean
@@ -82,11 +79,7 @@ Namespace ClsWebInventory
         End Function
 
         Private Shared Function ShopList(ByVal dt As DataTable) As List(Of Shop_Data)
-            Dim list As New List(Of Shop_Data)
-            For Each dr As DataRow In dt.Rows
-                list.Add(New Shop_Data With {.ProductLevelID = dr("productlevelid"), .ProductLevelName = dr("productlevelname")})
-            Next
-            Return list
+            Return dt.Rows.Cast(Of DataRow).Select(Function(dr) New Shop_Data With {.ProductLevelID = dr("productlevelid"), .ProductLevelName = dr("productlevelname")}).ToList
         End Function
     End Class
 

@@ -167,72 +167,39 @@ Namespace POSInventoryPOROModule
 
         '---------------------------- materials, lists, settings, permissions ----------------------------
         Public Function Material_GetMaterialByCode(ByVal materialCode As String, ByVal docData As Document_Data, ByVal materials As List(Of ListMaterialDetail_Data), ByRef resultText As String) As Boolean
-            For Each dr As DataRow In objDB.List("SELECT m.materialid, m.materialname, m.addamount, m.materialtaxtype, u.unitid FROM materials m" &
-                    " LEFT JOIN materialunit u ON u.materialid=m.materialid AND u.isdefault=1 WHERE m.materialcode=@p0", objCnn, materialCode).Rows
-                Dim material As New ListMaterialDetail_Data
-                material.MaterialID = dr("materialid")
-                material.MaterialName = dr("materialname")
-                material.AddAmount = dr("addamount")
-                material.AddUnitLargeID = If(IsDBNull(dr("unitid")), 0, dr("unitid"))
-                material.MaterialTaxType = dr("materialtaxtype")
-                materials.Add(material)
-            Next
+            materials.AddRange(Rows("SELECT m.materialid, m.materialname, m.addamount, m.materialtaxtype, COALESCE(u.unitid, 0) AS unitid FROM materials m" &
+                " LEFT JOIN materialunit u ON u.materialid=m.materialid AND u.isdefault=1 WHERE m.materialcode=@p0", materialCode).Select(Function(dr) New ListMaterialDetail_Data With {
+                .MaterialID = dr("materialid"), .MaterialName = dr("materialname"), .AddAmount = dr("addamount"), .AddUnitLargeID = dr("unitid"), .MaterialTaxType = dr("materialtaxtype")}))
             Return materials.Count > 0
         End Function
 
         Public Function GetMaterialUnitNameForAddUpdateDocDetail(ByVal docData As Document_Data, ByVal docDetailID As Integer, ByVal materialID As Integer, ByVal flag As Boolean, ByVal shopID As Integer) As List(Of MaterialUnitForDocDetail_Data)
-            Dim units As New List(Of MaterialUnitForDocDetail_Data)
-            For Each dr As DataRow In objDB.List("SELECT unitid, unitname, defaultprice, isdefault FROM materialunit WHERE materialid=@p0 ORDER BY unitid", objCnn, materialID).Rows
-                Dim unit As New MaterialUnitForDocDetail_Data
-                unit.UnitLargeID = dr("unitid")
-                unit.UnitLargeName = dr("unitname")
-                unit.DefaultPrice = dr("defaultprice")
-                unit.IsDefault = CInt(dr("isdefault")) = 1
-                units.Add(unit)
-            Next
-            Return units
+            Return Rows("SELECT unitid, unitname, defaultprice, isdefault FROM materialunit WHERE materialid=@p0 ORDER BY unitid", materialID).Select(Function(dr) New MaterialUnitForDocDetail_Data With {
+                .UnitLargeID = dr("unitid"), .UnitLargeName = dr("unitname"), .DefaultPrice = dr("defaultprice"), .IsDefault = CInt(dr("isdefault")) = 1}).ToList
         End Function
 
         Public Function ListInventoryName(ByVal staffRoleID As Integer, ByVal docTypeID As Integer, ByVal inventoryList As List(Of ListInventory_Data), ByRef resultText As String) As Boolean
-            For Each dr As DataRow In objDB.List("SELECT productlevelid, productlevelname FROM productlevel ORDER BY productlevelid", objCnn).Rows
-                Dim inventory As New ListInventory_Data
-                inventory.InventoryID = dr("productlevelid")
-                inventory.InventoryName = dr("productlevelname")
-                inventoryList.Add(inventory)
-            Next
+            inventoryList.AddRange(Rows("SELECT productlevelid, productlevelname FROM productlevel ORDER BY productlevelid").Select(Function(dr) New ListInventory_Data With {
+                .InventoryID = dr("productlevelid"), .InventoryName = dr("productlevelname")}))
             Return True
         End Function
 
         'The accounts whose addresses print on the document; their ids are those of the inventories
         Public Function ListAccountDataForPrintCompanyAddressInDocument() As List(Of AccountForPrintCompanyAddress_Data)
-            Dim accountList As New List(Of AccountForPrintCompanyAddress_Data)
-            For Each dr As DataRow In objDB.List("SELECT accountid, accountname FROM account ORDER BY accountid", objCnn).Rows
-                Dim account As New AccountForPrintCompanyAddress_Data
-                account.AccountID = dr("accountid")
-                account.AccountName = dr("accountname")
-                accountList.Add(account)
-            Next
-            Return accountList
+            Return Rows("SELECT accountid, accountname FROM account ORDER BY accountid").Select(Function(dr) New AccountForPrintCompanyAddress_Data With {
+                .AccountID = dr("accountid"), .AccountName = dr("accountname")}).ToList
         End Function
 
         Public Function Vendor_ListVendorGroup(ByVal vendorGroupList As List(Of ListVendorGroup_Data), ByRef resultText As String) As Boolean
-            For Each dr As DataRow In objDB.List("SELECT vendorgroupid, vendorgroupname FROM vendorgroup ORDER BY vendorgroupid", objCnn).Rows
-                Dim vendorGroup As New ListVendorGroup_Data
-                vendorGroup.VendorGroupID = dr("vendorgroupid")
-                vendorGroup.VendorGroupName = dr("vendorgroupname")
-                vendorGroupList.Add(vendorGroup)
-            Next
+            vendorGroupList.AddRange(Rows("SELECT vendorgroupid, vendorgroupname FROM vendorgroup ORDER BY vendorgroupid").Select(Function(dr) New ListVendorGroup_Data With {
+                .VendorGroupID = dr("vendorgroupid"), .VendorGroupName = dr("vendorgroupname")}))
             Return True
         End Function
 
         'The vendors of a group that belongs to the shop
         Public Function Vendor_ListVendor(ByVal vendorGroupID As Integer, ByVal shopID As Integer, ByVal vendorList As List(Of ListVendorDetail_Data), ByRef resultText As String) As Boolean
-            For Each dr As DataRow In objDB.List("SELECT v.vendorid, v.vendorname FROM vendors v INNER JOIN vendorgroup g ON g.vendorgroupid=v.vendorgroupid WHERE v.vendorgroupid=@p0 AND g.shopid=@p1 ORDER BY v.vendorid", objCnn, vendorGroupID, shopID).Rows
-                Dim vendor As New ListVendorDetail_Data
-                vendor.VendorID = dr("vendorid")
-                vendor.VendorName = dr("vendorname")
-                vendorList.Add(vendor)
-            Next
+            vendorList.AddRange(Rows("SELECT v.vendorid, v.vendorname FROM vendors v INNER JOIN vendorgroup g ON g.vendorgroupid=v.vendorgroupid WHERE v.vendorgroupid=@p0 AND g.shopid=@p1 ORDER BY v.vendorid",
+                vendorGroupID, shopID).Select(Function(dr) New ListVendorDetail_Data With {.VendorID = dr("vendorid"), .VendorName = dr("vendorname")}))
             Return True
         End Function
 
@@ -301,6 +268,10 @@ Namespace POSInventoryPOROModule
             detail.MaterialNetPrice = gross - detail.MaterialDiscount
             detail.MaterialVAT = If(detail.MaterialVATType = 2, detail.MaterialNetPrice * Setting("VATPercent") / 100, 0)
         End Sub
+
+        Private Function Rows(ByVal sql As String, ByVal ParamArray values() As Object) As IEnumerable(Of DataRow)
+            Return objDB.List(sql, objCnn, values).Rows.Cast(Of DataRow)
+        End Function
 
         Private Function Setting(ByVal name As String) As Decimal
             Dim dt As DataTable = objDB.List("SELECT value FROM setting WHERE name=@p0", objCnn, name)
