@@ -27,6 +27,7 @@ Public Class PageTests
         Assert.DoesNotContain("disabled", b.Tag("btnCreateDocument"))
         Assert.Equal({"1", "2"}, b.Options("ddlInv"))
         Assert.Equal({"0", "1", "2"}, b.Options("ddlVendorGroup"))
+        Assert.Equal({"0"}, b.Options("ddlVendor"))
         Assert.Equal({"0", "1", "2"}, b.Options("ddlAccountData"))
         Assert.Equal(CStr(Now.Year), b.Selected("RdoDocs_DdlYear"))
         Assert.Equal(CStr(Now.Day), b.Selected("RdoDocs_DdlDay"))

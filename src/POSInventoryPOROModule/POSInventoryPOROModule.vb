@@ -81,6 +81,7 @@ Namespace POSInventoryPOROModule
             docData.InvoiceRef = dr("invoiceref")
             docData.DocumentNote = dr("documentnote")
             docData.TemplateLockProperty.LockAddNewDocDetail = dr("lockaddnewdocdetail")
+            Dim vatPercent As Decimal = Setting("VATPercent")
             For Each line As DataRow In objDB.List("SELECT l.*, m.materialcode, m.materialname, u.unitname FROM docdetail l INNER JOIN materials m ON m.materialid=l.materialid" &
                     " INNER JOIN materialunit u ON u.unitid=l.unitid WHERE l.documentid=@p0 ORDER BY l.docdetailid", objCnn, docID).Rows
                 Dim detail As New DocDetail_Data
@@ -94,7 +95,7 @@ Namespace POSInventoryPOROModule
                 detail.DiscountAmount = line("discountamount")
                 detail.DiscountPercent = line("discountpercent")
                 detail.MaterialVATType = line("vattype")
-                CalculateLine(detail)
+                CalculateLine(detail, vatPercent)
                 docData.DocDetailList.Add(detail)
                 docData.DocSummary.SubTotal += detail.Amount * detail.PricePerUnit
                 docData.DocSummary.Discount += detail.MaterialDiscount
@@ -161,7 +162,7 @@ Namespace POSInventoryPOROModule
                 detail.DiscountAmount = discount
             End If
             detail.MaterialVATType = vatType
-            CalculateLine(detail)
+            CalculateLine(detail, Setting("VATPercent"))
             Return detail.MaterialNetPrice + detail.MaterialVAT
         End Function
 
@@ -262,11 +263,11 @@ Namespace POSInventoryPOROModule
             Return LoadDocumentDetail(docData.DocumentID, docData.DocumentShopID, False, 0, 0, docData, resultText)
         End Function
 
-        Private Sub CalculateLine(ByVal detail As DocDetail_Data)
+        Private Sub CalculateLine(ByVal detail As DocDetail_Data, ByVal vatPercent As Decimal)
             Dim gross As Decimal = detail.Amount * detail.PricePerUnit
             detail.MaterialDiscount = If(detail.DiscountAmount > 0, detail.DiscountAmount, gross * detail.DiscountPercent / 100)
             detail.MaterialNetPrice = gross - detail.MaterialDiscount
-            detail.MaterialVAT = If(detail.MaterialVATType = 2, detail.MaterialNetPrice * Setting("VATPercent") / 100, 0)
+            detail.MaterialVAT = If(detail.MaterialVATType = 2, detail.MaterialNetPrice * vatPercent / 100, 0)
         End Sub
 
         Private Function Rows(ByVal sql As String, ByVal ParamArray values() As Object) As IEnumerable(Of DataRow)
