@@ -107,6 +107,7 @@ Public Class PageTests
         Assert.Equal({"3", "4"}, b.Options("ddlUnit"))
         Assert.Equal({"2.00", "55.00", "2", "117.70"}, {b.Field("txtAmount"), b.Field("txtPricePerUnit"), b.Selected("ddlVAT"), b.Text("lbTotal")})
         Assert.Equal("600.00", b.PostBack("ddlUnit", "ddlUnit", "4").Field("txtPricePerUnit"))
+        Assert.Contains("this.disabled=true;__doPostBack(&#39;btnSaveMaterial&#39;", b.Tag("btnSaveMaterial"))
         b.PostBack("btnSaveMaterial")
         Assert.Equal({"M002"}, LineCodes(b))
         Assert.Contains("<td style=""text-align:left;"">Case of 12</td><td style=""text-align:right;"">600.00</td>", b.Html)
