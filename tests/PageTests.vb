@@ -216,6 +216,7 @@ Public Class PageTests
         Next
         Assert.StartsWith("SearchVendors.aspx?Action=2&", b.Open(document).PostBack("", "btnSearchVendor", "...").WindowOpened())
         Assert.StartsWith("EDI.aspx?a=0&LangID=1", b.Open(document).PostBack("btnSendPoToSPA").WindowOpened())
+        Assert.StartsWith("SearchMaterials.aspx?Action=1%27&", b.Open(Page & "&Action=1'").PostBack("btnSearchMaterial").WindowOpened())
         b.Open(document & "&selMaterial=1&MaterialCode=M001")
         Assert.Equal({"M001", "Rice 5 kg", "1.00", "150.00"}, {b.Field("txtCode"), b.Text("lbMaterialName"), b.Field("txtAmount"), b.Field("txtPricePerUnit")})
         b.Open(document & "&vendorGroupID=2&vendorID=3&creditterm=1&creditday=45&vendorShopID=2")
@@ -228,6 +229,12 @@ Public Class PageTests
         Assert.Contains("disabled", clerk.Tag("btnAppove"))
         Assert.Contains("disabled", clerk.Tag("btnCancelDocment"))
         Assert.Contains("disabled", clerk.Tag("ddlInv"))
+        Execute("DELETE FROM staffpermission WHERE staffroleid=2 AND permissionitemid=18")
+        Try
+            Assert.Contains("disabled", Browser.SignIn("clerk", "clerk").Tag("btnCreateDocument"))
+        Finally
+            Execute("INSERT INTO staffpermission VALUES (2, 18)")
+        End Try
         Dim manager As Browser = CreatedDocument()
         Assert.DoesNotContain("disabled", manager.Tag("btnAppove"))
         Assert.False(IsHidden(manager, "cmdEditMultipleDocDetail"))

@@ -1119,7 +1119,6 @@ Partial Class Inventory_PurchaseRequest
                     btnCreateDocument.Disabled = True
                 End If
                 btnSeachDocument.Disabled = False
-                btnCreateDocument.Disabled = False
                 btnSave.Disabled = False
                 btnAppove.Disabled = True
                 btnCancelDocment.Disabled = True
@@ -1738,7 +1737,7 @@ Partial Class Inventory_PurchaseRequest
                 End If
             End If
         Catch ex As Exception
-
+            msgResponse.Text = ex.Message
         End Try
     End Sub
 
@@ -1812,7 +1811,7 @@ Partial Class Inventory_PurchaseRequest
     Protected Sub btnSearchMaterial_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSearchMaterial.ServerClick
         If checkConHQ = True Then
             Dim script As String = ""
-            script = "window.open('SearchMaterials.aspx?Action=" & Request.QueryString("Action") & "&RequestFormID=PurchaseRequest&DocumentID=" & hdfDocumentID.Value & "&DocumentShopID=" & hdfDocumentShopID.Value & pms_url & "', '', 'width=800,height=600,toolbar=0,location=0,directories=0,status=0,menuBar=0,scrollBars=1,resizable=1' ); newWindow.focus()"
+            script = "window.open('SearchMaterials.aspx?Action=" & Server.UrlEncode(Request.QueryString("Action")) & "&RequestFormID=PurchaseRequest&DocumentID=" & hdfDocumentID.Value & "&DocumentShopID=" & hdfDocumentShopID.Value & pms_url & "', '', 'width=800,height=600,toolbar=0,location=0,directories=0,status=0,menuBar=0,scrollBars=1,resizable=1' ); newWindow.focus()"
             Page.ClientScript.RegisterStartupScript(Me.GetType, "KEY", script, True)
         End If
     End Sub
@@ -1889,7 +1888,7 @@ Partial Class Inventory_PurchaseRequest
             End If
         End If
         If LoadNewDocument(DocumentShopID, DocumentID, 0, 0, resultText) = True Then
-            UnitName(docData, FocusControl.Price, CInt(hdfDocDetailID.Value), CInt(hdfMaterialID.Value), ddlUnit.SelectedValue, CInt(Request.QueryString("DocumentShopID")))
+            UnitName(docData, FocusControl.Price, CInt(hdfDocDetailID.Value), CInt(hdfMaterialID.Value), ddlUnit.SelectedValue, DocumentShopID)
         End If
     End Sub
     Protected Sub btnAppove_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAppove.ServerClick
