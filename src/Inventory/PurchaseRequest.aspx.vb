@@ -320,10 +320,10 @@ Partial Class Inventory_PurchaseRequest
     End Sub
 
     Private Sub InitialDocumentFormFromDocumentTypeProperty()
-        If objInv.HasTemplateForThisDocumentType(63) = False Then
+        If objInv.HasTemplateForThisDocumentType(PurchaseRequestID) = False Then
             btnCreateDocumentfromTemplate.Style.Add("display", "none")
         End If
-        docTypeProperty = objInv.GetDocumentTypePropertyData(63)
+        docTypeProperty = objInv.GetDocumentTypePropertyData(PurchaseRequestID)
         If docTypeProperty.NewDocumentOnlyFromTemplate <> 0 Then
             btnCreateDocument.Style.Add("display", "none")
         End If
@@ -1955,7 +1955,7 @@ Partial Class Inventory_PurchaseRequest
 
     Protected Sub cmdEditMultipleDocDetail_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdEditMultipleDocDetail.ServerClick
         Dim script As String = ""
-        script = "window.open('DocumentTemplate_EditMultiMaterials.aspx?Action=6&requestFormID=PurchaseRequest&DocumentID=" & hdfDocumentID.Value & "&DocumentShopID=" & hdfDocumentShopID.Value & "&DocumentTypeID=" & 63 & "&DisplayPrice=1" & pms_url & "','_blank','location=1,status=1,scrollbars=1,width=980,height=600')"
+        script = "window.open('DocumentTemplate_EditMultiMaterials.aspx?Action=6&requestFormID=PurchaseRequest&DocumentID=" & hdfDocumentID.Value & "&DocumentShopID=" & hdfDocumentShopID.Value & "&DocumentTypeID=" & PurchaseRequestID & "&DisplayPrice=1" & pms_url & "','_blank','location=1,status=1,scrollbars=1,width=980,height=600')"
         Page.ClientScript.RegisterStartupScript(Me.GetType, "KEY", script, True)
     End Sub
 End Class
