@@ -357,7 +357,6 @@ Partial Class Inventory_PurchaseRequest
         Try
             Dim language As String
             Dim msg As String
-            Dim tried As Integer = 0
             language = "Language02.xml"
             msg = Request.PhysicalApplicationPath
             msg &= "\Resources\"
@@ -588,7 +587,7 @@ Partial Class Inventory_PurchaseRequest
                     totalPrice = objDocData.DocDetailList(j).MaterialNetPrice
                     position = -1
                     hdfIndexList.Value = j
-                    sql = "materialcode='" & docData.DocDetailList(j).MaterialCode.ToString.Replace("'", "''") & "'"
+                    sql = "materialcode='" & docData.DocDetailList(j).MaterialCode.Replace("'", "''") & "'"
                     Dim drMaterialVendor As DataRow() = dtMaterialVendor.Select(sql)
                     If drMaterialVendor.GetUpperBound(0) >= 0 Then
                         lbMaterialSupplier.Text = drMaterialVendor(0).Item("SupplierMaterialCode")
@@ -620,7 +619,7 @@ Partial Class Inventory_PurchaseRequest
                             str.Append("<td style=""text-align:center;""></td>")
                             str.Append("<td style=""text-align:left;"">" & objDocData.DocDetailList(j).MaterialCode & "</td>")
                         End If
-                        sql = "materialcode='" & docData.DocDetailList(j).MaterialCode.ToString.Replace("'", "''") & "'"
+                        sql = "materialcode='" & docData.DocDetailList(j).MaterialCode.Replace("'", "''") & "'"
                         Dim drMaterialVendor As DataRow() = dtMaterialVendor.Select(sql)
                         If drMaterialVendor.GetUpperBound(0) >= 0 Then
                             str.Append("<td style=""text-align:left;"">" & drMaterialVendor(0).Item("SupplierMaterialCode") & "</td>")
@@ -674,7 +673,7 @@ Partial Class Inventory_PurchaseRequest
                             str1.Append("<td style=""text-align:center;""></td>")
                             str1.Append("<td style=""text-align:left;"">" & objDocData.DocDetailList(j).MaterialCode & "</td>")
                         End If
-                        sql = "materialcode='" & docData.DocDetailList(j).MaterialCode.ToString.Replace("'", "''") & "'"
+                        sql = "materialcode='" & docData.DocDetailList(j).MaterialCode.Replace("'", "''") & "'"
                         Dim drMaterialVendor As DataRow() = dtMaterialVendor.Select(sql)
                         If drMaterialVendor.GetUpperBound(0) >= 0 Then
                             str1.Append("<td style=""text-align:left;"">" & drMaterialVendor(0).Item("SupplierMaterialCode") & "</td>")
@@ -1265,7 +1264,6 @@ Partial Class Inventory_PurchaseRequest
         Dim resultText As String = ""
         Dim materials As List(Of POSInventoryPOROModule.ListMaterialDetail_Data)
         Dim pricePerUnit As Decimal = 0
-        Dim netValueIncDis As Decimal = 0
         Dim discountAmount As Boolean = False
         If ddlDiscount.SelectedValue = 2 Then
             discountAmount = True
@@ -1335,7 +1333,6 @@ Partial Class Inventory_PurchaseRequest
         Dim discount As Decimal = 0
         Dim pricePerUnit As Decimal = 0
         Dim totalPrice As Decimal = 0
-        Dim netValueIncDis As Decimal = 0
         Dim resultText As String = ""
         Dim discountAmount As Boolean = False
         If ddlDiscount.SelectedValue = 2 Then
@@ -1916,7 +1913,7 @@ Partial Class Inventory_PurchaseRequest
                         If ApproveDocument(docData, resultText) = True Then
                             Response.Redirect("PurchaseRequest.aspx?Action=2&DocumentID=" & hdfDocumentID.Value & "&DocumentShopID=" & hdfDocumentShopID.Value & pms_url)
                         Else
-                            msgResponse.Text = resultText.ToString
+                            msgResponse.Text = resultText
                         End If
                     Else
                         Me.ClientScript.RegisterStartupScript(Me.GetType, "myalert", "alert('" & msgCheckMaterial & "');", True)
