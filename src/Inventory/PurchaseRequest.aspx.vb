@@ -535,9 +535,9 @@ Partial Class Inventory_PurchaseRequest
 
         '==========================ข้อมูลวัตถุดิบ================================
         chk.InnerHtml = " <input type=""checkbox"" id=""chks_11"" type=""checkbox"" class=""chks_11"">"
-        Dim str As New System.Text.StringBuilder
-        Dim str1 As New System.Text.StringBuilder
-        Dim str2 As New System.Text.StringBuilder
+        Dim rowsAboveEdit As New System.Text.StringBuilder
+        Dim rowsBelowEdit As New System.Text.StringBuilder
+        Dim footer As New System.Text.StringBuilder
         Dim available As String = ""
         If objDocData.DocDetailList.Count > 0 Then
             btnDelete.Disabled = False
@@ -598,111 +598,111 @@ Partial Class Inventory_PurchaseRequest
                     If position > -1 Then
                         If row = 0 Then
                             If objDocData.DocDetailList(j).Amount <= 0 Then
-                                str.Append("<tr class=""row1""" & alert & " " & available & ">")
+                                rowsAboveEdit.Append("<tr class=""row1""" & alert & " " & available & ">")
                             Else
-                                str.Append("<tr class=""row1""" & alert & ">")
+                                rowsAboveEdit.Append("<tr class=""row1""" & alert & ">")
                             End If
                             row = 1
                         Else
                             If objDocData.DocDetailList(j).Amount <= 0 Then
-                                str.Append("<tr class=""row0""" & alert & " " & available & ">")
+                                rowsAboveEdit.Append("<tr class=""row0""" & alert & " " & available & ">")
                             Else
-                                str.Append("<tr class=""row0""" & alert & ">")
+                                rowsAboveEdit.Append("<tr class=""row0""" & alert & ">")
                             End If
                             row = 0
                         End If
-                        str.Append("<td style=""text-align:center;"">" & index & "</td>")
+                        rowsAboveEdit.Append("<td style=""text-align:center;"">" & index & "</td>")
                         If objDocData.DocumentStatus = 1 And templateLockAddNewDocDetail = 0 Then
-                            str.Append("<td style=""text-align:center;""><input type=""checkbox"" id=""cb" & j & """ class=""chks_12"" name=""chk"" value=""" & objDocData.DocDetailList(j).DocDetailID & """></td>")
-                            str.Append("<td style=""text-align:left;""><a href=""PurchaseRequest.aspx?Action=3&ModeEdit=1&DocDetailID=" & objDocData.DocDetailList(j).DocDetailID & "&DocumentID=" & hdfDocumentID.Value & "&DocumentShopID=" & hdfDocumentShopID.Value & pms_url & """>" & objDocData.DocDetailList(j).MaterialCode & "</a></td>")
+                            rowsAboveEdit.Append("<td style=""text-align:center;""><input type=""checkbox"" id=""cb" & j & """ class=""chks_12"" name=""chk"" value=""" & objDocData.DocDetailList(j).DocDetailID & """></td>")
+                            rowsAboveEdit.Append("<td style=""text-align:left;""><a href=""PurchaseRequest.aspx?Action=3&ModeEdit=1&DocDetailID=" & objDocData.DocDetailList(j).DocDetailID & "&DocumentID=" & hdfDocumentID.Value & "&DocumentShopID=" & hdfDocumentShopID.Value & pms_url & """>" & objDocData.DocDetailList(j).MaterialCode & "</a></td>")
                         Else
-                            str.Append("<td style=""text-align:center;""></td>")
-                            str.Append("<td style=""text-align:left;"">" & objDocData.DocDetailList(j).MaterialCode & "</td>")
+                            rowsAboveEdit.Append("<td style=""text-align:center;""></td>")
+                            rowsAboveEdit.Append("<td style=""text-align:left;"">" & objDocData.DocDetailList(j).MaterialCode & "</td>")
                         End If
                         sql = "materialcode='" & docData.DocDetailList(j).MaterialCode.Replace("'", "''") & "'"
                         Dim drMaterialVendor As DataRow() = dtMaterialVendor.Select(sql)
                         If drMaterialVendor.GetUpperBound(0) >= 0 Then
-                            str.Append("<td style=""text-align:left;"">" & drMaterialVendor(0).Item("SupplierMaterialCode") & "</td>")
+                            rowsAboveEdit.Append("<td style=""text-align:left;"">" & drMaterialVendor(0).Item("SupplierMaterialCode") & "</td>")
                         Else
-                            str.Append("<td style=""text-align:left;""></td>")
+                            rowsAboveEdit.Append("<td style=""text-align:left;""></td>")
                         End If
-                        str.Append(" <td style=""text-align:left;"">" & objDocData.DocDetailList(j).MaterialName & "</td>")
-                        str.Append("<td style=""text-align:center;"">" & objDocData.DocDetailList(j).Amount.ToString(formatObject.MaterialQtyFormat, InvC) & "</td>")
-                        str.Append("<td style=""text-align:left;"">" & objDocData.DocDetailList(j).UnitName & "</td>")
-                        str.Append("<td style=""text-align:right;"">" & objDocData.DocDetailList(j).PricePerUnit.ToString(formatObject.CurrencyFormat, InvC) & "</td>")
-                        str.Append("<td style=""text-align:right;"">" & objDocData.DocDetailList(j).MaterialDiscount.ToString(formatObject.CurrencyFormat, InvC) & "</td>")
+                        rowsAboveEdit.Append(" <td style=""text-align:left;"">" & objDocData.DocDetailList(j).MaterialName & "</td>")
+                        rowsAboveEdit.Append("<td style=""text-align:center;"">" & objDocData.DocDetailList(j).Amount.ToString(formatObject.MaterialQtyFormat, InvC) & "</td>")
+                        rowsAboveEdit.Append("<td style=""text-align:left;"">" & objDocData.DocDetailList(j).UnitName & "</td>")
+                        rowsAboveEdit.Append("<td style=""text-align:right;"">" & objDocData.DocDetailList(j).PricePerUnit.ToString(formatObject.CurrencyFormat, InvC) & "</td>")
+                        rowsAboveEdit.Append("<td style=""text-align:right;"">" & objDocData.DocDetailList(j).MaterialDiscount.ToString(formatObject.CurrencyFormat, InvC) & "</td>")
                         Select Case objDocData.DocDetailList(j).MaterialVATType
                             Case 0
-                                str.Append("<td style=""text-align:center;"">N</td>")
+                                rowsAboveEdit.Append("<td style=""text-align:center;"">N</td>")
                             Case 1
-                                str.Append("<td style=""text-align:center;"">E</td>")
+                                rowsAboveEdit.Append("<td style=""text-align:center;"">E</td>")
                             Case 2
-                                str.Append("<td style=""text-align:center;"">V</td>")
+                                rowsAboveEdit.Append("<td style=""text-align:center;"">V</td>")
                         End Select
                         If objDocData.DocDetailList(j).MaterialVATType = 2 Then
-                            str.Append("<td style=""text-align:right;"">" & (objDocData.DocDetailList(j).MaterialVAT + objDocData.DocDetailList(j).MaterialNetPrice).ToString(formatObject.CurrencyFormat, InvC) & "</td>")
+                            rowsAboveEdit.Append("<td style=""text-align:right;"">" & (objDocData.DocDetailList(j).MaterialVAT + objDocData.DocDetailList(j).MaterialNetPrice).ToString(formatObject.CurrencyFormat, InvC) & "</td>")
                         Else
-                            str.Append("<td style=""text-align:right;"">" & objDocData.DocDetailList(j).MaterialNetPrice.ToString(formatObject.CurrencyFormat, InvC) & "</td>")
+                            rowsAboveEdit.Append("<td style=""text-align:right;"">" & objDocData.DocDetailList(j).MaterialNetPrice.ToString(formatObject.CurrencyFormat, InvC) & "</td>")
                         End If
 
-                        str.Append("<td>")
-                        str.Append("</td>")
+                        rowsAboveEdit.Append("<td>")
+                        rowsAboveEdit.Append("</td>")
 
-                        str.Append("</tr>")
+                        rowsAboveEdit.Append("</tr>")
                     Else
                         If row = 0 Then
                             If objDocData.DocDetailList(j).Amount <= 0 Then
-                                str1.Append("<tr class=""row1""" & alert & " " & available & ">")
+                                rowsBelowEdit.Append("<tr class=""row1""" & alert & " " & available & ">")
                             Else
-                                str1.Append("<tr class=""row1""" & alert & ">")
+                                rowsBelowEdit.Append("<tr class=""row1""" & alert & ">")
                             End If
                             row = 1
                         Else
                             If objDocData.DocDetailList(j).Amount <= 0 Then
-                                str1.Append("<tr class=""row0""" & alert & " " & available & ">")
+                                rowsBelowEdit.Append("<tr class=""row0""" & alert & " " & available & ">")
                             Else
-                                str1.Append("<tr class=""row0""" & alert & ">")
+                                rowsBelowEdit.Append("<tr class=""row0""" & alert & ">")
                             End If
                             row = 0
                         End If
-                        str1.Append("<td style=""text-align:center;"">" & index & "</td>")
+                        rowsBelowEdit.Append("<td style=""text-align:center;"">" & index & "</td>")
                         If objDocData.DocumentStatus = 1 And templateLockAddNewDocDetail = 0 Then
-                            str1.Append("<td style=""text-align:center;""><input type=""checkbox"" id=""cb" & j & """ class=""chks_12"" name=""chk"" value=""" & objDocData.DocDetailList(j).DocDetailID & """></td>")
-                            str1.Append("<td style=""text-align:left;""><a href=""PurchaseRequest.aspx?Action=3&ModeEdit=1&DocDetailID=" & objDocData.DocDetailList(j).DocDetailID & "&DocumentID=" & hdfDocumentID.Value & "&DocumentShopID=" & hdfDocumentShopID.Value & pms_url & """>" & objDocData.DocDetailList(j).MaterialCode & "</a></td>")
+                            rowsBelowEdit.Append("<td style=""text-align:center;""><input type=""checkbox"" id=""cb" & j & """ class=""chks_12"" name=""chk"" value=""" & objDocData.DocDetailList(j).DocDetailID & """></td>")
+                            rowsBelowEdit.Append("<td style=""text-align:left;""><a href=""PurchaseRequest.aspx?Action=3&ModeEdit=1&DocDetailID=" & objDocData.DocDetailList(j).DocDetailID & "&DocumentID=" & hdfDocumentID.Value & "&DocumentShopID=" & hdfDocumentShopID.Value & pms_url & """>" & objDocData.DocDetailList(j).MaterialCode & "</a></td>")
                         Else
-                            str1.Append("<td style=""text-align:center;""></td>")
-                            str1.Append("<td style=""text-align:left;"">" & objDocData.DocDetailList(j).MaterialCode & "</td>")
+                            rowsBelowEdit.Append("<td style=""text-align:center;""></td>")
+                            rowsBelowEdit.Append("<td style=""text-align:left;"">" & objDocData.DocDetailList(j).MaterialCode & "</td>")
                         End If
                         sql = "materialcode='" & docData.DocDetailList(j).MaterialCode.Replace("'", "''") & "'"
                         Dim drMaterialVendor As DataRow() = dtMaterialVendor.Select(sql)
                         If drMaterialVendor.GetUpperBound(0) >= 0 Then
-                            str1.Append("<td style=""text-align:left;"">" & drMaterialVendor(0).Item("SupplierMaterialCode") & "</td>")
+                            rowsBelowEdit.Append("<td style=""text-align:left;"">" & drMaterialVendor(0).Item("SupplierMaterialCode") & "</td>")
                         Else
-                            str1.Append("<td style=""text-align:left;""></td>")
+                            rowsBelowEdit.Append("<td style=""text-align:left;""></td>")
                         End If
-                        str1.Append(" <td style=""text-align:left;"">" & objDocData.DocDetailList(j).MaterialName & "</td>")
-                        str1.Append("<td style=""text-align:center;"">" & objDocData.DocDetailList(j).Amount.ToString(formatObject.MaterialQtyFormat, InvC) & "</td>")
-                        str1.Append("<td style=""text-align:left;"">" & objDocData.DocDetailList(j).UnitName & "</td>")
-                        str1.Append("<td style=""text-align:right;"">" & objDocData.DocDetailList(j).PricePerUnit.ToString(formatObject.CurrencyFormat, InvC) & "</td>")
-                        str1.Append("<td style=""text-align:right;"">" & objDocData.DocDetailList(j).MaterialDiscount.ToString(formatObject.CurrencyFormat, InvC) & "</td>")
+                        rowsBelowEdit.Append(" <td style=""text-align:left;"">" & objDocData.DocDetailList(j).MaterialName & "</td>")
+                        rowsBelowEdit.Append("<td style=""text-align:center;"">" & objDocData.DocDetailList(j).Amount.ToString(formatObject.MaterialQtyFormat, InvC) & "</td>")
+                        rowsBelowEdit.Append("<td style=""text-align:left;"">" & objDocData.DocDetailList(j).UnitName & "</td>")
+                        rowsBelowEdit.Append("<td style=""text-align:right;"">" & objDocData.DocDetailList(j).PricePerUnit.ToString(formatObject.CurrencyFormat, InvC) & "</td>")
+                        rowsBelowEdit.Append("<td style=""text-align:right;"">" & objDocData.DocDetailList(j).MaterialDiscount.ToString(formatObject.CurrencyFormat, InvC) & "</td>")
                         Select Case objDocData.DocDetailList(j).MaterialVATType
                             Case 0
-                                str1.Append("<td style=""text-align:center;"">N</td>")
+                                rowsBelowEdit.Append("<td style=""text-align:center;"">N</td>")
                             Case 1
-                                str1.Append("<td style=""text-align:center;"">E</td>")
+                                rowsBelowEdit.Append("<td style=""text-align:center;"">E</td>")
                             Case 2
-                                str1.Append("<td style=""text-align:center;"">V</td>")
+                                rowsBelowEdit.Append("<td style=""text-align:center;"">V</td>")
                         End Select
                         If objDocData.DocDetailList(j).MaterialVATType = 2 Then
-                            str1.Append("<td style=""text-align:right;"">" & (objDocData.DocDetailList(j).MaterialVAT + objDocData.DocDetailList(j).MaterialNetPrice).ToString(formatObject.CurrencyFormat, InvC) & "</td>")
+                            rowsBelowEdit.Append("<td style=""text-align:right;"">" & (objDocData.DocDetailList(j).MaterialVAT + objDocData.DocDetailList(j).MaterialNetPrice).ToString(formatObject.CurrencyFormat, InvC) & "</td>")
                         Else
-                            str1.Append("<td style=""text-align:right;"">" & objDocData.DocDetailList(j).MaterialNetPrice.ToString(formatObject.CurrencyFormat, InvC) & "</td>")
+                            rowsBelowEdit.Append("<td style=""text-align:right;"">" & objDocData.DocDetailList(j).MaterialNetPrice.ToString(formatObject.CurrencyFormat, InvC) & "</td>")
                         End If
 
-                        str1.Append("<td>")
-                        str1.Append("</td>")
+                        rowsBelowEdit.Append("<td>")
+                        rowsBelowEdit.Append("</td>")
 
-                        str1.Append("</tr>")
+                        rowsBelowEdit.Append("</tr>")
                     End If
                 End If
                 index += 1
@@ -720,35 +720,35 @@ Partial Class Inventory_PurchaseRequest
             lbGrandTotal.Text = GrandTotal.ToString(formatObject.CurrencyFormat, InvC)
         End If
 
-        str2.Append("<tfoot>")
-        str2.Append("<tr style=""height:25px;"">")
-        str2.Append("<td colspan=""12"">")
-        str2.Append("<div class=""pagination"">")
+        footer.Append("<tfoot>")
+        footer.Append("<tr style=""height:25px;"">")
+        footer.Append("<td colspan=""12"">")
+        footer.Append("<div class=""pagination"">")
         If objDocData.InsertStaffID > 0 Then
-            str2.Append("<span style=""font-weight : bold;"">Created by: </span><span>" & StaffInfo(objDocData.InsertStaffID) & "</span> &nbsp;&nbsp;")
+            footer.Append("<span style=""font-weight : bold;"">Created by: </span><span>" & StaffInfo(objDocData.InsertStaffID) & "</span> &nbsp;&nbsp;")
         End If
         If objDocData.UpdateStaffID > 0 Then
-            str2.Append("<span style=""font-weight : bold;"">Updated by: </span><span>" & StaffInfo(objDocData.UpdateStaffID) & "</span> &nbsp;&nbsp;")
+            footer.Append("<span style=""font-weight : bold;"">Updated by: </span><span>" & StaffInfo(objDocData.UpdateStaffID) & "</span> &nbsp;&nbsp;")
         End If
         If objDocData.ApproveDocStaffID > 0 Then
-            str2.Append("<span style=""font-weight : bold;"">Approve by: </span><span>" & StaffInfo(objDocData.ApproveDocStaffID) & "</span> &nbsp;&nbsp;")
+            footer.Append("<span style=""font-weight : bold;"">Approve by: </span><span>" & StaffInfo(objDocData.ApproveDocStaffID) & "</span> &nbsp;&nbsp;")
         End If
         If objDocData.CancelStaffID > 0 Then
-            str2.Append("<span style=""font-weight : bold;"">Cancel by: </span><span>" & StaffInfo(objDocData.CancelStaffID) & "</span> &nbsp;&nbsp;")
+            footer.Append("<span style=""font-weight : bold;"">Cancel by: </span><span>" & StaffInfo(objDocData.CancelStaffID) & "</span> &nbsp;&nbsp;")
         End If
-        str2.Append("</div>")
-        str2.Append("</td>")
-        str2.Append("</tr>")
-        str2.Append("</tfoot>")
+        footer.Append("</div>")
+        footer.Append("</td>")
+        footer.Append("</tr>")
+        footer.Append("</tfoot>")
         If docData.DocumentStatus = 1 And templateLockAddNewDocDetail = 0 Then
             trEdit.Style.Add("display", "")
         Else
             trEdit.Style.Add("display", "none")
         End If
 
-        tr1.Text = str.ToString
-        tr2.Text = str1.ToString
-        ft.Text = str2.ToString
+        tr1.Text = rowsAboveEdit.ToString
+        tr2.Text = rowsBelowEdit.ToString
+        ft.Text = footer.ToString
         If foundEditRow Then
             Dim materials As List(Of POSInventoryPOROModule.ListMaterialDetail_Data) = SearchMaterialByCodeAndName(docData, materialCode, resultText)
             If materials.Count > 0 Then
@@ -1511,7 +1511,7 @@ Partial Class Inventory_PurchaseRequest
 
     Public Function SaveDocument(ByVal inventoryID As Integer, ByVal isForSaveTempDocument As Boolean, ByRef resultText As String) As Boolean
         Dim dueDay As Integer
-        Dim b As Boolean
+        Dim saved As Boolean
         Dim accountID As Integer
         Dim Note As String = ""
         Dim Invoice As String = ""
@@ -1554,11 +1554,11 @@ Partial Class Inventory_PurchaseRequest
         Invoice = txtInvoice.Text.Replace("'", "").Replace("=", "")
 
         If isForSaveTempDocument = False Then
-            b = objInv.SavePODocumentDataIntoDB(docData, inventoryID, docDay, creditTerm, dueDay, dueDate, ddlVendor.SelectedValue, ddlVendorGroup.SelectedValue, accountID, Note, Invoice, resultText)
+            saved = objInv.SavePODocumentDataIntoDB(docData, inventoryID, docDay, creditTerm, dueDay, dueDate, ddlVendor.SelectedValue, ddlVendorGroup.SelectedValue, accountID, Note, Invoice, resultText)
         Else
-            b = objInv.TempDocument_SavePODocumentDataIntoDB(docData, inventoryID, docDay, creditTerm, dueDay, dueDate, ddlVendor.SelectedValue, ddlVendorGroup.SelectedValue, accountID, Note, Invoice, resultText)
+            saved = objInv.TempDocument_SavePODocumentDataIntoDB(docData, inventoryID, docDay, creditTerm, dueDay, dueDate, ddlVendor.SelectedValue, ddlVendorGroup.SelectedValue, accountID, Note, Invoice, resultText)
         End If
-        If b = True Then
+        If saved = True Then
             hdfDocumentID.Value = docData.DocumentID
             hdfDocumentShopID.Value = docData.DocumentShopID
             hdfDocumentStatus.Value = docData.DocumentStatus
@@ -1754,11 +1754,11 @@ Partial Class Inventory_PurchaseRequest
             If chk <> "" Then
                 chkData = chk
                 If chkData.IndexOf(",") >= 0 Then
-                    Dim str() = chkData.Split(",")
+                    Dim checkedIDs() = chkData.Split(",")
                     docDetailId = New Integer() {}
-                    For index As Integer = 0 To str.Length - 1
+                    For index As Integer = 0 To checkedIDs.Length - 1
                         ReDim Preserve docDetailId(docDetailId.Length)
-                        docDetailId(docDetailId.Length - 1) = CInt(str(index))
+                        docDetailId(docDetailId.Length - 1) = CInt(checkedIDs(index))
                     Next
                 Else
                     docDetailId = New Integer() {}
